@@ -1,0 +1,11 @@
+Imports MySql.Data.MySqlClient
+
+Namespace POSMySQL.POSControl
+    Public Class CDBUtil
+        Public Function EstablishConnection() As MySqlConnection
+            Dim objCnn As New MySqlConnection(ConfigurationManager.ConnectionStrings("POS").ConnectionString)
+            objCnn.Open()
+            Return objCnn
+        End Function
+    End Class
+End Namespace

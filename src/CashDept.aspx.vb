@@ -109,7 +109,7 @@ Public Class CashOut_Page_CashOut_Dept
     End Sub
 
     Protected Sub gvResult_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles gvResult.RowCommand
-        Dim CashDeptID As Integer = CInt(gvResult.DataKeys(Int32.Parse(e.CommandArgument.ToString())).Value.ToString())
+        Dim CashDeptID As Integer = CInt(gvResult.DataKeys(Int32.Parse(e.CommandArgument.ToString())).Value)
         Hidden1.Value = CStr(CashDeptID)
         If e.CommandName = "cmEdit" Then
             Dim dt As DataTable
